@@ -160,7 +160,7 @@ Public Class Form1
         Dim estop As Integer = Convert.ToInt32(B.Text)
 
         If estop = 0 Then
-            estop = bytes.Length - start
+            estop = bytes.Length
 
         End If
 
