@@ -40,65 +40,66 @@ Public Class CarrecInOut
         Dim lastTime As Integer = 0
         ' Cleared before parsing, so a failed read leaves the list empty or partly filled.
         record.Clear()
-        ' CarRec is a structure, so Add stores a copy. Fields set in earlier passes stay in this
-        ' variable and carry into later entries.
+        ' CarRec is a structure, so Add stores a copy. Each pass sets every field from bytes 0 to 31
+        ' of the record at index.
         Dim zatim As CarRec = New CarRec
         ' A 65-byte file gives index values 0 and 32 (two entries), because 64 is not less than
         ' 64.
         While (index < fInfo.Length - 1)
-            Console.Write(lastTime)
-            Select Case lastTime
-                Case 0
-                    Dim retDword() As Short = New Short() {0, 0, 0, 0}
-                    Buffer.BlockCopy(fInfo, 0, retDword, 0, 4)
-                    zatim.Time = retDword(0)
-                Case 4
-                    Dim retDword() As Integer = New Integer() {0, 0, 0, 0}
-                    Buffer.BlockCopy(fInfo, 4, retDword, 0, 2)
-                    zatim.velocityX = retDword(0) / 16383.5
-                Case 6
-                    Dim retDword() As Integer = New Integer() {0, 0, 0, 0}
-                    Buffer.BlockCopy(fInfo, 6, retDword, 0, 2)
-                    zatim.velocityY = retDword(0) / 16383.5
-                Case 8
-                    Dim retDword() As Integer = New Integer() {0, 0, 0, 0}
-                    Buffer.BlockCopy(fInfo, 8, retDword, 0, 2)
-                    zatim.velocityZ = retDword(0) / 16383.5
-                Case 10
-                    zatim.XYZRightX = Single.Parse(CType(fInfo(index) / 127, String))
-                Case 11
-                    zatim.XYZRightY = Single.Parse(CType(fInfo(index) / 127, String))
-                Case 12
-                    zatim.XYZRightZ = Single.Parse(CType(fInfo(index) / 127, String))
-                Case 13
-                    zatim.XYZTopX = Single.Parse(CType(fInfo(index) / 127, String))
-                Case 14
-                    zatim.XYZTopY = Single.Parse(CType(fInfo(index) / 127, String))
-                Case 15
-                    zatim.XYZTopZ = Single.Parse(CType(fInfo(index) / 127, String))
-                Case 16
-                    zatim.SteeringAngle = Single.Parse(CType(fInfo(index) / 20, String))
-                Case 17
-                    zatim.GasPedalPower = Single.Parse(CType(fInfo(index) / 100, String))
-                Case 18
-                    zatim.BreakPedalPower = Single.Parse(CType(fInfo(index) / 100, String))
-                Case 19
-                    zatim.Handbrake = Byte.Parse(fInfo(index))
-                Case 20
-                    Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
-                    Buffer.BlockCopy(fInfo, 20, retDword, 0, 4)
-                    zatim.PositionX = retDword(0)
-                Case 24
-                    Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
-                    Buffer.BlockCopy(fInfo, 24, retDword, 0, 4)
-                    zatim.PositionY = retDword(0)
-                Case 28
-                    Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
-                    Buffer.BlockCopy(fInfo, 28, retDword, 0, 4)
-                    zatim.PositionZ = retDword(0)
-            End Select
+            For lastTime = 0 To 31
+                Console.Write(lastTime)
+                Select Case lastTime
+                    Case 0
+                        Dim retDword() As Integer = New Integer() {0, 0, 0, 0}
+                        Buffer.BlockCopy(fInfo, index, retDword, 0, 4)
+                        zatim.Time = retDword(0)
+                    Case 4
+                        Dim retDword() As Short = New Short() {0, 0, 0, 0}
+                        Buffer.BlockCopy(fInfo, index + 4, retDword, 0, 2)
+                        zatim.velocityX = retDword(0)
+                    Case 6
+                        Dim retDword() As Short = New Short() {0, 0, 0, 0}
+                        Buffer.BlockCopy(fInfo, index + 6, retDword, 0, 2)
+                        zatim.velocityY = retDword(0)
+                    Case 8
+                        Dim retDword() As Short = New Short() {0, 0, 0, 0}
+                        Buffer.BlockCopy(fInfo, index + 8, retDword, 0, 2)
+                        zatim.velocityZ = retDword(0)
+                    Case 10
+                        zatim.XYZRightX = fInfo(index + 10)
+                    Case 11
+                        zatim.XYZRightY = fInfo(index + 11)
+                    Case 12
+                        zatim.XYZRightZ = fInfo(index + 12)
+                    Case 13
+                        zatim.XYZTopX = fInfo(index + 13)
+                    Case 14
+                        zatim.XYZTopY = fInfo(index + 14)
+                    Case 15
+                        zatim.XYZTopZ = fInfo(index + 15)
+                    Case 16
+                        zatim.SteeringAngle = fInfo(index + 16)
+                    Case 17
+                        zatim.GasPedalPower = fInfo(index + 17)
+                    Case 18
+                        zatim.BreakPedalPower = fInfo(index + 18)
+                    Case 19
+                        zatim.Handbrake = Byte.Parse(fInfo(index + 19))
+                    Case 20
+                        Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
+                        Buffer.BlockCopy(fInfo, index + 20, retDword, 0, 4)
+                        zatim.PositionX = retDword(0)
+                    Case 24
+                        Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
+                        Buffer.BlockCopy(fInfo, index + 24, retDword, 0, 4)
+                        zatim.PositionY = retDword(0)
+                    Case 28
+                        Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
+                        Buffer.BlockCopy(fInfo, index + 28, retDword, 0, 4)
+                        zatim.PositionZ = retDword(0)
+                End Select
+            Next
             record.Add(zatim)
-            lastTime = lastTime + 1
             index = index + 32
         End While
     End Sub

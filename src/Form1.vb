@@ -18,8 +18,7 @@ Public Class Form1
     Dim offset As Integer = 0
 
     ''' <summary>
-    ''' Holds the header from the last loadTest. WriteBinaryWPL writes it back with the counts
-    ''' zeroed.
+    ''' Holds the header from the last loadTest. WriteBinaryWPL writes it back with its counts.
     ''' </summary>
     Public pt As ptrx
 
@@ -92,10 +91,10 @@ Public Class Form1
                     template.RotationZ = br.ReadSingle
                     template.RotationW = br.ReadSingle
                     template.Hash = br.ReadInt32
-                    template.Unknown1 = br.ReadInt32
+                    template.Unknown1 = br.ReadUInt32
                     template.LOD_Index = br.ReadInt32
-                    template.Unknown2 = br.ReadInt32
-                    template.Unknown3 = br.ReadInt32
+                    template.Unknown2 = br.ReadUInt32
+                    template.Unknown3 = br.ReadSingle
                     inst.Add(template)
                     TextBox.AppendText(template.PositionX & vbNewLine)
                     TextBox.AppendText(template.PositionY & vbNewLine)
@@ -132,9 +131,8 @@ Public Class Form1
                     ' Only the text before the first space is kept.
                     Dim txt As String() = line.Split(New Char() {" "c})
                     If txt.Length > 0 Then
-                        ' Contains checks the whole output text. A name that already appears
-                        ' anywhere, even inside a longer name, is not added again.
-                        If Not (Me.TextBox.Text.Contains(txt(0))) Then
+                        ' A name that is already a line of the output is not added again.
+                        If Not (Me.TextBox.Lines.Contains(txt(0))) Then
                             Me.TextBox.AppendText(txt(0) & vbNewLine)
 
 
@@ -173,7 +171,7 @@ Public Class Form1
 
                 ' Buffer.BlockCopy copies raw memory, so the short is the first two bytes in the
                 ' machine's byte order.
-                Buffer.BlockCopy(bytes, start, stamp, 0, 2)
+                Buffer.BlockCopy(bytes, start, stamp, 0, Math.Min(2, bytes.Length - start))
                 TextBox.AppendText("########### AT BYTE " & start & vbNewLine)
                 TextBox.AppendText("I:  " & CInt(Convert.ToInt16(stamp(0))) & vbNewLine)
 
@@ -181,7 +179,7 @@ Public Class Form1
                 If Not onlyInts Then
 
                     Dim stamp2(3) As Single
-                    Buffer.BlockCopy(bytes, start, stamp2, 0, 4)
+                    Buffer.BlockCopy(bytes, start, stamp2, 0, Math.Min(4, bytes.Length - start))
 
 
                     Dim stampByte(3) As Byte
@@ -200,9 +198,9 @@ Public Class Form1
                     ' about 0.5, and 32767 gives 2.0.
                     TextBox.AppendText("F:  " & Convert.ToInt16(stamp(0)) / 16383.5 & vbNewLine)
                     Dim stamp2(3) As Single
-                    ' Needs four bytes from start, so within the last three bytes of the file
-                    ' BlockCopy throws ArgumentException.
-                    Buffer.BlockCopy(bytes, start, stamp2, 0, 4)
+                    ' Within the last three bytes of the file only the bytes left are copied, and
+                    ' the rest stay zero.
+                    Buffer.BlockCopy(bytes, start, stamp2, 0, Math.Min(4, bytes.Length - start))
 
                     TextBox.AppendText("F:  " & Convert.ToSingle(stamp2(0)) & vbNewLine)
                     stepSize = 2
@@ -229,9 +227,8 @@ Public Class Form1
                     isAsword = True
                     For x As Integer = 1 To 83 Step 1
                         Dim stampByte2(3) As Byte
-                        ' A run that reaches the end of the file makes BlockCopy throw
-                        ' ArgumentException.
-                        Buffer.BlockCopy(bytes, start + x, stampByte2, 0, 1)
+                        ' Past the end of the file the byte stays zero, which ends the run.
+                        If start + x < bytes.Length Then Buffer.BlockCopy(bytes, start + x, stampByte2, 0, 1)
                         stampChar(0) = Convert.ToChar(stampByte2(0))
                         result = Convert.ToString(stampChar(0))
                         If (Asc(result) >= Asc("A") And Asc(result) <= Asc("Z")) Or
@@ -400,17 +397,10 @@ Public Class Form1
             Exit Sub
         End If
 
-        ' The counts are zeroed before sizing. Both record loops below then run no iterations, and
-        ' the output holds only the header words and zero bytes.
-        pt.instCount = 0
-        pt.garageCount = 0
-        pt.ParkedCars = 0
-
-
         Dim count As Int32
 
         ' Sizes come from the structures: ptrx is sixteen Int32 (64 bytes), Instance is 48 and
-        ' ParkedCars is 56. With both counts zero this gives 64 + 48 + 56 + 1 = 169 bytes.
+        ' ParkedCars is 56. With 2 instances and 1 car this gives 64 + 144 + 112 + 1 = 321 bytes.
         Dim instsize As Integer = Marshal.SizeOf(pt) + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (Marshal.SizeOf(cars) * (pt.ParkedCars + 1)) + 1
         Dim RRR_Data(instsize - 1) As Byte
 
@@ -472,24 +462,24 @@ Public Class Form1
             ' Structure assignment copies, so every car written holds the same placeholder values.
             Dim t As ParkedCars = inchecked
 
-            ' Car records start one 48-byte slot after the last instance. With instCount 0 the
-            ' first car is at byte 116.
-            Buffer.BlockCopy(New Single() {t.PositionX}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count), 4)
-            Buffer.BlockCopy(New Single() {t.PositionY}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 4, 4)
-            Buffer.BlockCopy(New Single() {t.PositionZ}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 8, 4)
+            ' Car records follow the last instance directly. With instCount 2 the first car is at
+            ' byte 164.
+            Buffer.BlockCopy(New Single() {t.PositionX}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count), 4)
+            Buffer.BlockCopy(New Single() {t.PositionY}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 4, 4)
+            Buffer.BlockCopy(New Single() {t.PositionZ}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 8, 4)
 
-            Buffer.BlockCopy(New Single() {t.RotationX}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 12, 4)
-            Buffer.BlockCopy(New Single() {t.RotationY}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 16, 4)
-            Buffer.BlockCopy(New Single() {t.RotationZ}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 20, 4)
+            Buffer.BlockCopy(New Single() {t.RotationX}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 12, 4)
+            Buffer.BlockCopy(New Single() {t.RotationY}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 16, 4)
+            Buffer.BlockCopy(New Single() {t.RotationZ}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 20, 4)
 
-            Buffer.BlockCopy(New Int32() {t.Hash}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 24, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown1}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 28, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown2}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 32, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown3}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 36, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown4}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 40, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown5}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 44, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown6}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 48, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown7}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (56 * count) + 52, 4)
+            Buffer.BlockCopy(New Int32() {t.Hash}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 24, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown1}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 28, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown2}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 32, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown3}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 36, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown4}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 40, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown5}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 44, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown6}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 48, 4)
+            Buffer.BlockCopy(New Int32() {t.Unknown7}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 52, 4)
 
         Next
 

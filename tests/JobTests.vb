@@ -41,7 +41,8 @@ Public Class JobTests
         End Get
     End Property
 
-    ''' <summary>A placement file: header word 3, then instance i at 1.5 + i with hash 1000 + i.</summary>
+    ''' <summary>A placement file: header word 3, then instance i at 1.5 + i with hash 1000 + i,
+    ''' Unknown1 -1 and Unknown3 0.25.</summary>
     Private Shared Function Placement(instances As Integer, cars As Integer) As Byte()
         Dim bytes(68 + 48 * instances + 56 * cars - 1) As Byte
         BitConverter.GetBytes(3).CopyTo(bytes, 0)
@@ -50,6 +51,8 @@ Public Class JobTests
         For i = 0 To instances - 1
             BitConverter.GetBytes(1.5F + i).CopyTo(bytes, 68 + 48 * i)
             BitConverter.GetBytes(1000 + i).CopyTo(bytes, 68 + 48 * i + 28)
+            BitConverter.GetBytes(-1).CopyTo(bytes, 68 + 48 * i + 32)
+            BitConverter.GetBytes(0.25F).CopyTo(bytes, 68 + 48 * i + 44)
         Next
         Return bytes
     End Function
@@ -79,7 +82,7 @@ Public Class JobTests
         Assert.Equal({"1", "68 : 56"}, boxes)
         Assert.Equal(2, form.inst.Count)
         Assert.Equal(26, Lines.Length)
-        Assert.Equal({"1.5", "1000", "##############", "2.5", "1001"}, {Lines(0), Lines(7), Lines(12), Lines(13), Lines(20)})
+        Assert.Equal({"1.5", "1000", "4294967295", "0.25", "##############", "2.5", "1001"}, {Lines(0), Lines(7), Lines(8), Lines(11), Lines(12), Lines(13), Lines(20)})
     End Sub
 
     <Fact>
@@ -91,13 +94,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub WriteBinaryFileKeepsTheLoadedHeader()
+    Public Sub WriteBinaryFileWritesTheLoadedInstancesThenTheCars()
         LoadPlacement()
         form.Button5.PerformClick()
         Dim bytes = File.ReadAllBytes("temp_cars.wpl")
-        Assert.Equal(169, bytes.Length)
-        Assert.Equal(3, BitConverter.ToInt32(bytes, 0))
-        Assert.True(bytes.Skip(4).All(Function(b) b = 0))
+        Assert.Equal(321, bytes.Length)
+        Assert.Equal({3, 2, 0, 0, 1}, Enumerable.Range(0, 5).Select(Function(i) BitConverter.ToInt32(bytes, 4 * i)))
+        Assert.Equal(Placement(2, 1).Skip(68).Take(96), bytes.Skip(68).Take(96))
+        Assert.Equal(1.0F, BitConverter.ToSingle(bytes, 164))
         Assert.Equal("3", boxes.Last())
     End Sub
 
@@ -123,9 +127,15 @@ Public Class JobTests
     Public Sub SaveRrrAppendsRecordsThatLoadRrrLists()
         form.Button7.PerformClick()
         form.Button7.PerformClick()
-        Assert.Equal(65, New FileInfo("test.rrr").Length)
+        Dim bytes = File.ReadAllBytes("test.rrr")
+        Assert.Equal(65, bytes.Length)
+        BitConverter.GetBytes(40000).CopyTo(bytes, 32)
+        File.WriteAllBytes("test.rrr", bytes)
         form.Button6.PerformClick()
-        Assert.Equal({"15600", "##########", "15600", "##########"}, Lines)
+        Assert.Equal({"15600", "##########", "40000", "##########"}, Lines)
+        form.Button7.PerformClick()
+        bytes = File.ReadAllBytes("test.rrr")
+        Assert.Equal(bytes.Skip(64).Take(32), bytes.Take(32))
     End Sub
 
     <Fact>
@@ -139,14 +149,16 @@ Public Class JobTests
 
     <Fact>
     Public Sub ToZeroReadsFromFromToTheEnd()
-        ReadAudio(New Byte(15) {}, 8, 0, form.Button2)
-        Assert.Equal({"########### AT BYTE 8", "########### AT BYTE 12"}, Lines.Where(Function(l) l.Contains("AT BYTE")))
+        ReadAudio(New Byte(17) {}, 8, 0, form.Button2)
+        Assert.Equal({"########### AT BYTE 8", "########### AT BYTE 12", "########### AT BYTE 16"}, Lines.Where(Function(l) l.Contains("AT BYTE")))
     End Sub
 
     <Fact>
     Public Sub CharsListsRunsOfThreeOrMoreInTheRange()
         ReadAudio(Text.Encoding.ASCII.GetBytes("QRS" & vbNullChar & "ENGINE_01" & New String(vbNullChar, 3) & "AB" & vbNullChar & vbNullChar & "Z9_" & vbNullChar & "WXY" & vbNullChar), 4, 24, form.Button3)
         Assert.Equal({"ENGINE_01 #### at byte : 4", "Z9_ #### at byte : 20"}, Lines)
+        ReadAudio(Text.Encoding.ASCII.GetBytes("WXY"), 0, 0, form.Button3)
+        Assert.Equal({"WXY #### at byte : 0"}, Lines)
     End Sub
 
     <Fact>
