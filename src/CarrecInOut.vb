@@ -34,72 +34,72 @@ Public Class CarrecInOut
     Public Shared Sub loadRRR()
         ' This relative path resolves against the process working directory, not the executable
         ' folder.
-        Dim fInfo As Byte() = File.ReadAllBytes("test.rrr")
+        Dim bytes As Byte() = File.ReadAllBytes("test.rrr")
 
         Dim index As Integer = 0
-        Dim lastTime As Integer = 0
+        Dim offset As Integer = 0
         ' Cleared before parsing, so a failed read leaves the list empty or partly filled.
         record.Clear()
         ' CarRec is a structure, so Add stores a copy. Each pass sets every field from bytes 0 to 31
         ' of the record at index.
-        Dim zatim As CarRec = New CarRec
+        Dim rec As CarRec = New CarRec
         ' A 65-byte file gives index values 0 and 32 (two entries), because 64 is not less than
         ' 64.
-        While (index < fInfo.Length - 1)
-            For lastTime = 0 To 31
-                Console.Write(lastTime)
-                Select Case lastTime
+        While (index < bytes.Length - 1)
+            For offset = 0 To 31
+                Console.Write(offset)
+                Select Case offset
                     Case 0
                         Dim retDword() As Integer = New Integer() {0, 0, 0, 0}
-                        Buffer.BlockCopy(fInfo, index, retDword, 0, 4)
-                        zatim.Time = retDword(0)
+                        Buffer.BlockCopy(bytes, index, retDword, 0, 4)
+                        rec.Time = retDword(0)
                     Case 4
-                        Dim retDword() As Short = New Short() {0, 0, 0, 0}
-                        Buffer.BlockCopy(fInfo, index + 4, retDword, 0, 2)
-                        zatim.velocityX = retDword(0)
+                        Dim retWord() As Short = New Short() {0, 0, 0, 0}
+                        Buffer.BlockCopy(bytes, index + 4, retWord, 0, 2)
+                        rec.velocityX = retWord(0)
                     Case 6
-                        Dim retDword() As Short = New Short() {0, 0, 0, 0}
-                        Buffer.BlockCopy(fInfo, index + 6, retDword, 0, 2)
-                        zatim.velocityY = retDword(0)
+                        Dim retWord() As Short = New Short() {0, 0, 0, 0}
+                        Buffer.BlockCopy(bytes, index + 6, retWord, 0, 2)
+                        rec.velocityY = retWord(0)
                     Case 8
-                        Dim retDword() As Short = New Short() {0, 0, 0, 0}
-                        Buffer.BlockCopy(fInfo, index + 8, retDword, 0, 2)
-                        zatim.velocityZ = retDword(0)
+                        Dim retWord() As Short = New Short() {0, 0, 0, 0}
+                        Buffer.BlockCopy(bytes, index + 8, retWord, 0, 2)
+                        rec.velocityZ = retWord(0)
                     Case 10
-                        zatim.XYZRightX = fInfo(index + 10)
+                        rec.XYZRightX = bytes(index + 10)
                     Case 11
-                        zatim.XYZRightY = fInfo(index + 11)
+                        rec.XYZRightY = bytes(index + 11)
                     Case 12
-                        zatim.XYZRightZ = fInfo(index + 12)
+                        rec.XYZRightZ = bytes(index + 12)
                     Case 13
-                        zatim.XYZTopX = fInfo(index + 13)
+                        rec.XYZTopX = bytes(index + 13)
                     Case 14
-                        zatim.XYZTopY = fInfo(index + 14)
+                        rec.XYZTopY = bytes(index + 14)
                     Case 15
-                        zatim.XYZTopZ = fInfo(index + 15)
+                        rec.XYZTopZ = bytes(index + 15)
                     Case 16
-                        zatim.SteeringAngle = fInfo(index + 16)
+                        rec.SteeringAngle = bytes(index + 16)
                     Case 17
-                        zatim.GasPedalPower = fInfo(index + 17)
+                        rec.GasPedalPower = bytes(index + 17)
                     Case 18
-                        zatim.BreakPedalPower = fInfo(index + 18)
+                        rec.BreakPedalPower = bytes(index + 18)
                     Case 19
-                        zatim.Handbrake = Byte.Parse(fInfo(index + 19))
+                        rec.Handbrake = Byte.Parse(bytes(index + 19))
                     Case 20
-                        Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
-                        Buffer.BlockCopy(fInfo, index + 20, retDword, 0, 4)
-                        zatim.PositionX = retDword(0)
+                        Dim retSingle() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
+                        Buffer.BlockCopy(bytes, index + 20, retSingle, 0, 4)
+                        rec.PositionX = retSingle(0)
                     Case 24
-                        Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
-                        Buffer.BlockCopy(fInfo, index + 24, retDword, 0, 4)
-                        zatim.PositionY = retDword(0)
+                        Dim retSingle() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
+                        Buffer.BlockCopy(bytes, index + 24, retSingle, 0, 4)
+                        rec.PositionY = retSingle(0)
                     Case 28
-                        Dim retDword() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
-                        Buffer.BlockCopy(fInfo, index + 28, retDword, 0, 4)
-                        zatim.PositionZ = retDword(0)
+                        Dim retSingle() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
+                        Buffer.BlockCopy(bytes, index + 28, retSingle, 0, 4)
+                        rec.PositionZ = retSingle(0)
                 End Select
             Next
-            record.Add(zatim)
+            record.Add(rec)
             index = index + 32
         End While
     End Sub
@@ -112,72 +112,72 @@ Public Class CarrecInOut
         ' 65 bytes, with a trailing zero.
         Dim outBytes(32 * record.Count()) As Byte
         While (i < record.Count)
-            Dim zatim = record(i)
+            Dim rec = record(i)
 
             Dim retDword(0) As Integer
-            retDword(0) = zatim.Time
+            retDword(0) = rec.Time
             ' Record i starts at 32 * i. Record 2 starts at 64, and its PositionX is at 84.
             ' BlockCopy writes in the platform byte order.
             Buffer.BlockCopy(retDword, 0, outBytes, (32 * i), 4)
 
-            Dim retDword2(0) As Short
-            retDword2(0) = Convert.ToInt16(zatim.velocityX)
-            Buffer.BlockCopy(retDword2, 0, outBytes, ((32 * i) + 4), 2)
+            Dim retWord(0) As Short
+            retWord(0) = Convert.ToInt16(rec.velocityX)
+            Buffer.BlockCopy(retWord, 0, outBytes, ((32 * i) + 4), 2)
 
-            retDword2(0) = CShort(zatim.velocityY)
-            Buffer.BlockCopy(retDword2, 0, outBytes, ((32 * i) + 6), 2)
+            retWord(0) = CShort(rec.velocityY)
+            Buffer.BlockCopy(retWord, 0, outBytes, ((32 * i) + 6), 2)
 
-            retDword2(0) = CShort(zatim.velocityZ)
-            Buffer.BlockCopy(retDword2, 0, outBytes, ((32 * i) + 8), 2)
+            retWord(0) = CShort(rec.velocityZ)
+            Buffer.BlockCopy(retWord, 0, outBytes, ((32 * i) + 8), 2)
 
             Dim retByte(0) As Byte
 
-            retByte(0) = zatim.XYZRightX
+            retByte(0) = rec.XYZRightX
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 10), 1)
 
-            retByte(0) = CByte(zatim.XYZRightY)
+            retByte(0) = CByte(rec.XYZRightY)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 11), 1)
 
-            retByte(0) = CByte(zatim.XYZRightZ)
+            retByte(0) = CByte(rec.XYZRightZ)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 12), 1)
 
-            retByte(0) = CByte(zatim.XYZTopX)
+            retByte(0) = CByte(rec.XYZTopX)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 13), 1)
 
-            retByte(0) = CByte(zatim.XYZTopY)
+            retByte(0) = CByte(rec.XYZTopY)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 14), 1)
 
-            retByte(0) = CByte(zatim.XYZTopZ)
+            retByte(0) = CByte(rec.XYZTopZ)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 15), 1)
 
-            retByte(0) = CByte(zatim.SteeringAngle)
+            retByte(0) = CByte(rec.SteeringAngle)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 16), 1)
 
-            retByte(0) = CByte(zatim.GasPedalPower)
+            retByte(0) = CByte(rec.GasPedalPower)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 17), 1)
 
-            retByte(0) = CByte(zatim.BreakPedalPower)
+            retByte(0) = CByte(rec.BreakPedalPower)
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 18), 1)
 
-            retByte(0) = zatim.Handbrake
+            retByte(0) = rec.Handbrake
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 19), 1)
 
             Dim retSingle(0) As Single
-            retSingle(0) = CSng(zatim.PositionX)
+            retSingle(0) = CSng(rec.PositionX)
             Buffer.BlockCopy(retSingle, 0, outBytes, ((32 * i) + 20), 4)
 
-            retSingle(0) = CSng(zatim.PositionY)
+            retSingle(0) = CSng(rec.PositionY)
             Buffer.BlockCopy(retSingle, 0, outBytes, ((32 * i) + 24), 4)
 
-            retSingle(0) = CSng(zatim.PositionZ)
+            retSingle(0) = CSng(rec.PositionZ)
             Buffer.BlockCopy(retSingle, 0, outBytes, ((32 * i) + 28), 4)
             i = i + 1
         End While
 
         ' FileMode.Create truncates any existing file before the bytes are written.
-        Using reader As BinaryWriter = New BinaryWriter(File.Open("test.rrr", FileMode.Create))
+        Using writer As BinaryWriter = New BinaryWriter(File.Open("test.rrr", FileMode.Create))
             For Each bt As Byte In outBytes
-                reader.Write(bt)
+                writer.Write(bt)
             Next
         End Using
     End Sub
