@@ -84,7 +84,7 @@ Public Class CarrecInOut
                     Case 18
                         rec.BreakPedalPower = bytes(index + 18)
                     Case 19
-                        rec.Handbrake = Byte.Parse(bytes(index + 19))
+                        rec.Handbrake = bytes(index + 19)
                     Case 20
                         Dim retSingle() As Single = New Single() {0.0F, 0.0F, 0.0F, 0.0F}
                         Buffer.BlockCopy(bytes, index + 20, retSingle, 0, 4)
@@ -121,13 +121,13 @@ Public Class CarrecInOut
             Buffer.BlockCopy(retDword, 0, outBytes, (32 * i), 4)
 
             Dim retWord(0) As Short
-            retWord(0) = Convert.ToInt16(rec.velocityX)
+            retWord(0) = rec.velocityX
             Buffer.BlockCopy(retWord, 0, outBytes, ((32 * i) + 4), 2)
 
-            retWord(0) = CShort(rec.velocityY)
+            retWord(0) = rec.velocityY
             Buffer.BlockCopy(retWord, 0, outBytes, ((32 * i) + 6), 2)
 
-            retWord(0) = CShort(rec.velocityZ)
+            retWord(0) = rec.velocityZ
             Buffer.BlockCopy(retWord, 0, outBytes, ((32 * i) + 8), 2)
 
             Dim retByte(0) As Byte
@@ -135,41 +135,41 @@ Public Class CarrecInOut
             retByte(0) = rec.XYZRightX
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 10), 1)
 
-            retByte(0) = CByte(rec.XYZRightY)
+            retByte(0) = rec.XYZRightY
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 11), 1)
 
-            retByte(0) = CByte(rec.XYZRightZ)
+            retByte(0) = rec.XYZRightZ
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 12), 1)
 
-            retByte(0) = CByte(rec.XYZTopX)
+            retByte(0) = rec.XYZTopX
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 13), 1)
 
-            retByte(0) = CByte(rec.XYZTopY)
+            retByte(0) = rec.XYZTopY
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 14), 1)
 
-            retByte(0) = CByte(rec.XYZTopZ)
+            retByte(0) = rec.XYZTopZ
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 15), 1)
 
-            retByte(0) = CByte(rec.SteeringAngle)
+            retByte(0) = rec.SteeringAngle
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 16), 1)
 
-            retByte(0) = CByte(rec.GasPedalPower)
+            retByte(0) = rec.GasPedalPower
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 17), 1)
 
-            retByte(0) = CByte(rec.BreakPedalPower)
+            retByte(0) = rec.BreakPedalPower
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 18), 1)
 
             retByte(0) = rec.Handbrake
             Buffer.BlockCopy(retByte, 0, outBytes, ((32 * i) + 19), 1)
 
             Dim retSingle(0) As Single
-            retSingle(0) = CSng(rec.PositionX)
+            retSingle(0) = rec.PositionX
             Buffer.BlockCopy(retSingle, 0, outBytes, ((32 * i) + 20), 4)
 
-            retSingle(0) = CSng(rec.PositionY)
+            retSingle(0) = rec.PositionY
             Buffer.BlockCopy(retSingle, 0, outBytes, ((32 * i) + 24), 4)
 
-            retSingle(0) = CSng(rec.PositionZ)
+            retSingle(0) = rec.PositionZ
             Buffer.BlockCopy(retSingle, 0, outBytes, ((32 * i) + 28), 4)
             i = i + 1
         End While
