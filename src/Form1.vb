@@ -308,7 +308,6 @@ Public Class Form1
         ' The first 28 bytes of each 48-byte record are shown as seven Singles, and the rest as
         ' Int32.
         While (pos < 68 + (48 * numinst(0)))
-            If (ofs = 0) Then ofs = 0
             Console.Write(ofs)
             While (ofs < 48)
                 If ofs >= 28 Then
@@ -333,7 +332,6 @@ Public Class Form1
         ' start at byte 164.
         pos = 68 + (48 * numinst(0))
         While (pos < 68 + (48 * numinst(0)) + (56 * numcar(0)))
-            If (ofs = 0) Then ofs = 0
             Console.Write(ofs)
             While (ofs < 56)
 
