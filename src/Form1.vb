@@ -338,13 +338,13 @@ Public Class Form1
 
                 ' Cars use the same split: bytes below offset 28 as Single, the rest as Int32.
                 If ofs >= 28 Then
-                    Dim DATA0(3) As Integer
-                    Buffer.BlockCopy(bytes, ofs + pos, DATA0, 0, 4)
-                    TextBox.AppendText("CARS @ : " & ofs & " : " & DATA0(0) & vbNewLine)
+                    Dim DATA(3) As Integer
+                    Buffer.BlockCopy(bytes, ofs + pos, DATA, 0, 4)
+                    TextBox.AppendText("CARS @ : " & ofs & " : " & DATA(0) & vbNewLine)
                 Else
-                    Dim DATA1(3) As Single
-                    Buffer.BlockCopy(bytes, ofs + pos, DATA1, 0, 4)
-                    TextBox.AppendText("CARS @ : " & ofs & " : " & DATA1(0) & vbNewLine)
+                    Dim DATAF(3) As Single
+                    Buffer.BlockCopy(bytes, ofs + pos, DATAF, 0, 4)
+                    TextBox.AppendText("CARS @ : " & ofs & " : " & DATAF(0) & vbNewLine)
 
                 End If
 
