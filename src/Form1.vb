@@ -124,9 +124,9 @@ Public Class Form1
         Dim ideList As String() = System.IO.Directory.GetFiles("f:\grand theft auto iv\grand theft auto iv\pc\data\maps\props\", "*.ide", System.IO.SearchOption.AllDirectories)
         For Each item As String In ideList
 
-            Dim children As String() = System.IO.File.ReadAllLines(item)
+            Dim lines As String() = System.IO.File.ReadAllLines(item)
 
-            For Each line As String In children
+            For Each line As String In lines
                 If line.Contains(text) Then
                     ' Only the text before the first space is kept.
                     Dim txt As String() = line.Split(New Char() {" "c})
