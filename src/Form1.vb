@@ -399,20 +399,20 @@ Public Class Form1
 
         ' Sizes come from the structures: ptrx is sixteen Int32 (64 bytes), Instance is 48 and
         ' ParkedCars is 56. With 2 instances and 1 car this gives 64 + 144 + 112 + 1 = 321 bytes.
-        Dim instsize As Integer = Marshal.SizeOf(pt) + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (Marshal.SizeOf(cars) * (pt.ParkedCars + 1)) + 1
-        Dim RRR_Data(instsize - 1) As Byte
+        Dim fileSize As Integer = Marshal.SizeOf(pt) + (Marshal.SizeOf(instanceTest) * (pt.instCount + 1)) + (Marshal.SizeOf(cars) * (pt.ParkedCars + 1)) + 1
+        Dim outBytes(fileSize - 1) As Byte
 
         ' pt.header is the value read by the last loadTest.
-        Buffer.BlockCopy(New Int32() {pt.header}, 0, RRR_Data, 0, 4)
-        Buffer.BlockCopy(New Int32() {pt.instCount}, 0, RRR_Data, 4, 4)
-        Buffer.BlockCopy(New Int32() {pt.unused1}, 0, RRR_Data, 8, 4)
-        Buffer.BlockCopy(New Int32() {pt.garageCount}, 0, RRR_Data, 12, 4)
-        Buffer.BlockCopy(New Int32() {pt.ParkedCars}, 0, RRR_Data, 16, 4)
+        Buffer.BlockCopy(New Int32() {pt.header}, 0, outBytes, 0, 4)
+        Buffer.BlockCopy(New Int32() {pt.instCount}, 0, outBytes, 4, 4)
+        Buffer.BlockCopy(New Int32() {pt.unused1}, 0, outBytes, 8, 4)
+        Buffer.BlockCopy(New Int32() {pt.garageCount}, 0, outBytes, 12, 4)
+        Buffer.BlockCopy(New Int32() {pt.ParkedCars}, 0, outBytes, 16, 4)
 
         ' x runs from 4 to 44, writing zero to offsets 20..63. New arrays are zero-filled, so
         ' bytes 64..67 are zero too.
         For x As Int32 = 4 To 47 Step 4
-            Buffer.BlockCopy(New Int32() {0}, 0, RRR_Data, 16 + x, 4)
+            Buffer.BlockCopy(New Int32() {0}, 0, outBytes, 16 + x, 4)
         Next
 
         For count = 0 To pt.instCount - 1 Step 1
@@ -421,69 +421,66 @@ Public Class Form1
 
             ' Record n starts at 68 + 48 * n, for example byte 164 for the third record. Field
             ' order matches the Instance structure.
-            Buffer.BlockCopy(New Single() {t.PositionX}, 0, RRR_Data, 68 + (48 * count), 4)
-            Buffer.BlockCopy(New Single() {t.PositionY}, 0, RRR_Data, 68 + (48 * count) + 4, 4)
-            Buffer.BlockCopy(New Single() {t.PositionZ}, 0, RRR_Data, 68 + (48 * count) + 8, 4)
+            Buffer.BlockCopy(New Single() {t.PositionX}, 0, outBytes, 68 + (48 * count), 4)
+            Buffer.BlockCopy(New Single() {t.PositionY}, 0, outBytes, 68 + (48 * count) + 4, 4)
+            Buffer.BlockCopy(New Single() {t.PositionZ}, 0, outBytes, 68 + (48 * count) + 8, 4)
 
 
-            Buffer.BlockCopy(New Single() {t.RotationX}, 0, RRR_Data, 68 + (48 * count) + 12, 4)
-            Buffer.BlockCopy(New Single() {t.RotationY}, 0, RRR_Data, 68 + (48 * count) + 16, 4)
-            Buffer.BlockCopy(New Single() {t.RotationZ}, 0, RRR_Data, 68 + (48 * count) + 20, 4)
-            Buffer.BlockCopy(New Single() {t.RotationW}, 0, RRR_Data, 68 + (48 * count) + 24, 4)
+            Buffer.BlockCopy(New Single() {t.RotationX}, 0, outBytes, 68 + (48 * count) + 12, 4)
+            Buffer.BlockCopy(New Single() {t.RotationY}, 0, outBytes, 68 + (48 * count) + 16, 4)
+            Buffer.BlockCopy(New Single() {t.RotationZ}, 0, outBytes, 68 + (48 * count) + 20, 4)
+            Buffer.BlockCopy(New Single() {t.RotationW}, 0, outBytes, 68 + (48 * count) + 24, 4)
 
-            Buffer.BlockCopy(New Int32() {t.Hash}, 0, RRR_Data, 68 + (48 * count) + 28, 4)
-            Buffer.BlockCopy(New UInt32() {t.Unknown1}, 0, RRR_Data, 68 + (48 * count) + 32, 4)
-            Buffer.BlockCopy(New Int32() {t.LOD_Index}, 0, RRR_Data, 68 + (48 * count) + 36, 4)
-            Buffer.BlockCopy(New UInt32() {t.Unknown2}, 0, RRR_Data, 68 + (48 * count) + 40, 4)
-            Buffer.BlockCopy(New Single() {t.Unknown3}, 0, RRR_Data, 68 + (48 * count) + 44, 4)
+            Buffer.BlockCopy(New Int32() {t.Hash}, 0, outBytes, 68 + (48 * count) + 28, 4)
+            Buffer.BlockCopy(New UInt32() {t.Unknown1}, 0, outBytes, 68 + (48 * count) + 32, 4)
+            Buffer.BlockCopy(New Int32() {t.LOD_Index}, 0, outBytes, 68 + (48 * count) + 36, 4)
+            Buffer.BlockCopy(New UInt32() {t.Unknown2}, 0, outBytes, 68 + (48 * count) + 40, 4)
+            Buffer.BlockCopy(New Single() {t.Unknown3}, 0, outBytes, 68 + (48 * count) + 44, 4)
 
 
         Next
-        Dim inchecked As ParkedCars = New ParkedCars()
-        inchecked.Hash = 0
-        inchecked.PositionX = 1.0F
-        inchecked.PositionY = 1.0F
-        inchecked.PositionZ = 1.0F
-        inchecked.RotationX = 1.0F
-        inchecked.RotationY = 1.0F
-        inchecked.RotationZ = 1.0F
-        inchecked.Unknown1 = 1
-        inchecked.Unknown2 = 1
-        inchecked.Unknown3 = 1
-        inchecked.Unknown4 = 1
-        inchecked.Unknown5 = 1
-        inchecked.Unknown6 = 1
-        inchecked.Unknown7 = 1
+        Dim placeholder As ParkedCars = New ParkedCars()
+        placeholder.Hash = 0
+        placeholder.PositionX = 1.0F
+        placeholder.PositionY = 1.0F
+        placeholder.PositionZ = 1.0F
+        placeholder.RotationX = 1.0F
+        placeholder.RotationY = 1.0F
+        placeholder.RotationZ = 1.0F
+        placeholder.Unknown1 = 1
+        placeholder.Unknown2 = 1
+        placeholder.Unknown3 = 1
+        placeholder.Unknown4 = 1
+        placeholder.Unknown5 = 1
+        placeholder.Unknown6 = 1
+        placeholder.Unknown7 = 1
 
 
         For count = 0 To pt.ParkedCars - 1 Step 1
-            ' Structure assignment copies, so every car written holds the same placeholder values.
-            Dim t As ParkedCars = inchecked
-
             ' Car records follow the last instance directly. With instCount 2 the first car is at
             ' byte 164.
-            Buffer.BlockCopy(New Single() {t.PositionX}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count), 4)
-            Buffer.BlockCopy(New Single() {t.PositionY}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 4, 4)
-            Buffer.BlockCopy(New Single() {t.PositionZ}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 8, 4)
+            Buffer.BlockCopy(New Single() {placeholder.PositionX}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count), 4)
+            Buffer.BlockCopy(New Single() {placeholder.PositionY}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 4, 4)
+            Buffer.BlockCopy(New Single() {placeholder.PositionZ}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 8, 4)
 
-            Buffer.BlockCopy(New Single() {t.RotationX}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 12, 4)
-            Buffer.BlockCopy(New Single() {t.RotationY}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 16, 4)
-            Buffer.BlockCopy(New Single() {t.RotationZ}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 20, 4)
+            Buffer.BlockCopy(New Single() {placeholder.RotationX}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 12, 4)
+            Buffer.BlockCopy(New Single() {placeholder.RotationY}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 16, 4)
+            Buffer.BlockCopy(New Single() {placeholder.RotationZ}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 20, 4)
 
-            Buffer.BlockCopy(New Int32() {t.Hash}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 24, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown1}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 28, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown2}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 32, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown3}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 36, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown4}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 40, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown5}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 44, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown6}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 48, 4)
-            Buffer.BlockCopy(New Int32() {t.Unknown7}, 0, RRR_Data, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 52, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Hash}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 24, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown1}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 28, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown2}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 32, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown3}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 36, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown4}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 40, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown5}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 44, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown6}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 48, 4)
+            Buffer.BlockCopy(New Int32() {placeholder.Unknown7}, 0, outBytes, 68 + (Marshal.SizeOf(instanceTest) * pt.instCount) + (56 * count) + 52, 4)
 
         Next
 
         ' FileMode.Create truncates any existing temp_cars.wpl in the current directory.
         Using w As New BinaryWriter(File.Open("temp_cars.wpl", FileMode.Create))
-            For Each element As Byte In RRR_Data
+            For Each element As Byte In outBytes
 
                 w.Write(element)
             Next
@@ -491,7 +488,7 @@ Public Class Form1
 
 
         Dim testTemp(3) As Int32
-        Buffer.BlockCopy(RRR_Data, 0, testTemp, 0, 4)
+        Buffer.BlockCopy(outBytes, 0, testTemp, 0, 4)
         MsgBox(testTemp(0))
     End Sub
 
